@@ -25,7 +25,6 @@ Module DenkiNumber
 	Declare Function AddAutonumber Lib "DenkiNum.dll" Alias "#1016" (ByVal hNumber As Integer, ByVal addValue As Integer) As Integer
 	Declare Function SubtractAutonumber Lib "DenkiNum.dll" Alias "#1017" (ByVal hNumber As Integer, ByVal subValue As Integer) As Integer
 	
-	Declare Function SmartCompareFileName Lib "DenkiNum.dll" Alias "#1018" (ByRef strNumber1 As String, ByRef strNumber2 As String) As Integer
 	
 	''' <summary>
 	''' Each successful OpenDLL adds one to the count and each CloseDLL removes one; the library is
@@ -95,7 +94,7 @@ Module DenkiNumber
         If pDllHandle = 0 Then
 
             strDllPathNull = strDllPath & vbNullChar
-            pDllHandle = dormeLix.LoadLibrary(strDllPathNull)
+            pDllHandle = Kernel32.LoadLibrary(strDllPathNull)
 
             If pDllHandle = 0 Then
                 OpenDLL = retOk
@@ -127,7 +126,7 @@ Module DenkiNumber
 
         ' DLLをアンロード
         If pLoadCount = 0 Then
-            dormeLix.FreeLibrary(pDllHandle)
+            Kernel32.FreeLibrary(pDllHandle)
             ' Clearing the handle makes the next OpenDLL load the library again and restart the
             ' count at 1.
             pDllHandle = 0

@@ -704,12 +704,9 @@ DONE:
         <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValArray, SizeConst:=14), VBFixedString(14)> Public cAlternate() As Char
     End Structure
 
-    Private Declare Function FindFirstFile Lib "kernel32" Alias "FindFirstFileA" (ByVal lpFileName As String, ByRef lpFindFileData As WIN32_FIND_DATA) As Integer
     Private Declare Function FindNextFile Lib "kernel32" Alias "FindNextFileA" (ByVal hFindFile As Integer, ByRef lpFindFileData As WIN32_FIND_DATA) As Integer
-    Private Declare Function FindClose Lib "kernel32" (ByVal hFindFile As Integer) As Integer
     Private Declare Function CopyFile Lib "kernel32" Alias "CopyFileA" (ByVal lpExistingFileName As String, ByVal lpNewFileName As String, ByVal bFailIfExists As Integer) As Integer
     Private Declare Function MoveFile Lib "kernel32" Alias "MoveFileA" (ByVal lpExistingFileName As String, ByVal lpNewFileName As String) As Integer
-    Private Declare Function DeleteFile Lib "kernel32" Alias "DeleteFileA" (ByVal lpFileName As String) As Integer
 
     Public Function TempPath() As String
         Dim tpath As String = New String(Chr(0), MAX_PATH)
@@ -1144,13 +1141,9 @@ SHOW_MSG:
 
     Public Const ERROR_SUCCESS As Short = 0
     Public Const KEY_QUERY_VALUE As Integer = &H1
-    Public Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As Integer, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef phkResult As Integer) As Integer
-    Public Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Integer, ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As Integer, ByVal lpData As String, ByRef lpcbData As Integer) As Integer
     Public Declare Function RegCloseKey Lib "advapi32.dll" (ByVal hKey As Integer) As Integer
     Public Const REG_SZ As Short = 1
 
-    Public Declare Function LoadLibrary Lib "kernel32" Alias "LoadLibraryA" (ByVal lpLibFileName As String) As Integer
-    Public Declare Function FreeLibrary Lib "kernel32" (ByVal hLibModule As Integer) As Integer
     Public Declare Function GetProcAddress Lib "kernel32" (ByVal hModule As Integer, ByVal lpProcName As String) As Integer
     Public Const DONT_RESOLVE_DLL_REFERENCES As Integer = 1
     Public Const LOAD_LIBRARY_AS_DATAFILE As Integer = 2

@@ -566,7 +566,7 @@ Partial Friend Class Form1
                 Parts(0) = szTemp
                 M = 1
                 For l = i + 1 To .RowCount - 1
-                    szKey2 = GetTM(DataGridView3, l, 1)
+                    szKey2 = GetTM(DataGridView3, l, 0)
                     '現キーとテストキーの比較及びSort
                     If szKey <> szKey2 Then
                         Exit For
@@ -609,7 +609,7 @@ Partial Friend Class Form1
                     Next k
                     For k = 0 To Kosuu - 1
                         For l = 0 To .ColumnCount - 1
-                            szTemp = strPart2(TB, WkBuf(k), l - 1, False)
+                            szTemp = strPart2(TB, WkBuf(k), l, False)
                             DataGridView3(l, i + k).Value = szTemp
                         Next l
                     Next k

@@ -146,6 +146,9 @@ Partial Friend Class Form1
     '情報ボタンデータ種類
     Private l_nLastTag As Integer
 
+    '終了処理(Form_Terminate_Program)実行済み
+    Private b As Boolean
+
 #End Region
 
 End Class

@@ -143,7 +143,7 @@ L4:         Call MsgBox("フロッピーメディアが準備されていませ�
         If dlgRet = DialogResult.OK Then
             ' "C:\a\b\x.csv" splits into "C:", "a", "b", "x.csv"; the last part is the file and
             ' the others make up the folder.
-            buObj = dlg.FileName.Split("\"c)
+            buObj = dlg.FileName.Split("\"c, "/"c)
             nCount = buObj.Length()
             If nCount >= 0 Then
                 szPrevDrive = buObj(0).Replace(":", "")

@@ -2,9 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Module Module1
-    Private Declare Function FindFirstFile Lib "kernel32" Alias "FindFirstFileA" (ByVal lpFileName As String, ByRef lpFindFileData As WIN32_FIND_DATA) As Integer
     Private Declare Function FindNextFile Lib "kernel32" Alias "FindNextFileA" (ByVal hFindFile As Integer, ByRef lpFindFileData As WIN32_FIND_DATA) As Integer
-    Private Declare Function FindClose Lib "kernel32" (ByVal hFindFile As Integer) As Integer
     Private Declare Function GetIgnoreSenbanNoExist Lib "DENKINM.dll" Alias "#1083" (ByVal strApplicationName As String, ByVal nBuffSize As Integer) As Integer
     Private Declare Function GetIgnoreSenbanEmpty Lib "DENKINM.dll" Alias "#1084" (ByVal strApplicationName As String, ByVal nBuffSize As Integer) As Integer
 
@@ -118,9 +116,9 @@ Module Module1
         bPrevExecute = True
         szPrevDrive = Mid(inputPath, 1, 1)
         For i = Len(inputPath) To 1 Step -1
-            If Mid(inputPath, i, 1) = "\" Then Exit For
+            If Mid(inputPath, i, 1) = "\" Or Mid(inputPath, i, 1) = "/" Then Exit For
         Next i
-        ' Expects a drive-letter path with a backslash after position 2. For "C:\work\a.csv" the
+        ' Expects a drive-letter path with a backslash (or slash) after position 2. For "C:\work\a.csv" the
         ' last backslash is at 8, giving szPrevPath "\work" and szPrevFile "a.csv".
         szPrevPath = Mid(inputPath, 3, i - 3)
         szPrevFile = Mid(inputPath, i + 1)

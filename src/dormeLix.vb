@@ -12,11 +12,7 @@ Module dormeLix
     Const REG_SZ As Short = 1
     Const MAX_PATH As Short = 260
 
-    Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As Integer, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef phkResult As Integer) As Integer
-    Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Integer, ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As Integer, ByVal lpData As String, ByRef lpcbData As Integer) As Integer
     Declare Function RegCloseKey Lib "advapi32.dll" (ByVal hKey As Integer) As Integer
-    Declare Function LoadLibrary Lib "kernel32" Alias "LoadLibraryA" (ByVal lpLibFileName As String) As Integer
-    Declare Function FreeLibrary Lib "kernel32" (ByVal hLibModule As Integer) As Integer
     Declare Function GetProcAddress Lib "kernel32" (ByVal hModule As Integer, ByVal lpProcName As String) As Integer
 
     Private Declare Function dormelixCheckLicense Lib "dormeLix.dll" (ByVal strApplicationName As String, ByRef dwInterval As Integer) As Integer
