@@ -649,7 +649,7 @@ Partial Friend Class Form1
         End If
 
         If g_nFileFormat = 0 Then
-            szExt = CStr(IIf(Val(gridView.Tag) = 2, ".TUB", ".KLB"))
+            szExt = CStr(IIf(Val(gridView.Tag) = 2, ".Tub", ".KLB"))
         ElseIf g_nFileFormat = 1 Then
             szExt = ".csv"
         Else

@@ -150,7 +150,7 @@ L4:         Call MsgBox("フロッピーメディアが準備されていませ�
                 szOutFolder = buObj(0)
                 ' With a single part this loop does not run.
                 For nIndex = 1 To nCount - 2
-                    szOutFolder = szOutFolder + "\\" + buObj(nIndex)
+                    szOutFolder = szOutFolder + "\" + buObj(nIndex)
                 Next
                 szOutFile = buObj(nCount - 1)
             End If
@@ -158,7 +158,7 @@ L4:         Call MsgBox("フロッピーメディアが準備されていませ�
             szPrevPath = dlg.FileName
             ' List and CSV names are remembered apart, so each mode proposes its own name.
             If l_bIsCsvOut = False Then szPrevFile = szOutFile Else szPrevCsvFile = szOutFile
-            szOutFolder = szOutFolder + "\\"
+            szOutFolder = szOutFolder + "\"
             bPrevExecute = True
             Return True
         Else
