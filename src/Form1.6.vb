@@ -558,12 +558,12 @@ Partial Friend Class Form1
         End If
 
         If nSelectFirstRow Then
-            ' CellSelect lets every cell of each row be selected, so the clipboard gets all
-            ' columns; the row tags are kept for pasting.
+            ' CellSelect lets every visible cell of each row be selected, so the clipboard gets
+            ' all shown columns; the row tags are kept for pasting.
             gridView.SelectionMode = DataGridViewSelectionMode.CellSelect
             For Each i As Integer In SelectRows
                 For j As Integer = 0 To gridView.ColumnCount - 1
-                    gridView.Rows(i).Cells(j).Selected = True
+                    gridView.Rows(i).Cells(j).Selected = gridView.Columns(j).Visible
                 Next
                 l_lstLastInfoTag.Add(gridView.Rows(i).Tag)
             Next

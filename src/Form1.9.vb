@@ -150,8 +150,8 @@ Partial Friend Class Form1
     Private Sub DataGridView2_ColumnHeaderMouseClick(sender As Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView2.ColumnHeaderMouseClick
         ' In ColumnHeaderSelect mode the grid selects the whole column itself.
         If DataGridView2.SelectionMode = DataGridViewSelectionMode.ColumnHeaderSelect Then Exit Sub
-        ' GetRowCount with None counts every row, so the loop covers them all.
-        Dim nCount As Integer = DataGridView2.Rows.GetRowCount(DataGridViewElementStates.None)
+        ' Rows.Count counts every row, so the loop covers them all.
+        Dim nCount As Integer = DataGridView2.Rows.Count
         If nCount <= 0 Then Exit Sub
         ' Setting CurrentCell changes the selection, so it has to come before ClearSelection.
         DataGridView2.CurrentCell = DataGridView2.Rows(0).Cells(e.ColumnIndex)
@@ -163,7 +163,7 @@ Partial Friend Class Form1
 
     Private Sub DataGridView3_ColumnHeaderMouseClick(sender As Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView3.ColumnHeaderMouseClick
         If DataGridView3.SelectionMode = DataGridViewSelectionMode.ColumnHeaderSelect Then Exit Sub
-        Dim nCount As Integer = DataGridView3.Rows.GetRowCount(DataGridViewElementStates.None)
+        Dim nCount As Integer = DataGridView3.Rows.Count
         If nCount <= 0 Then Exit Sub
         DataGridView3.CurrentCell = DataGridView3.Rows(0).Cells(e.ColumnIndex)
         DataGridView3.ClearSelection()

@@ -18,7 +18,6 @@ Module TestHelper
     Sub BehindLicence()
         CR = ControlChars.CrLf : TB = ControlChars.Tab : SEP = ";"
         g_szRegRoot = "ACAD-HotMarker"
-        DeleteSettings()
         GetReg()
         GetIgnoreSenbanValue()
         If Environment.GetEnvironmentVariable("CommonProgramFiles") Is Nothing Then
@@ -39,6 +38,7 @@ Module TestHelper
         If szList IsNot Nothing Then args.Add(szList)
         mono_runtime_set_main_args(args.Count, args.ToArray())
         Messages.Clear()
+        l_qAnswer.Clear()
         Dim f As New Form1
         f.Show()
         Application.DoEvents()
@@ -54,6 +54,46 @@ Module TestHelper
         l_qAnswer.Clear()
     End Sub
 
+    ' リストファイルを作る。先頭 5 行が見出し（3 行目が表題行）、各行は "," 区切りの値
+    Function MakeList(ByVal szPath As String, ByVal ParamArray rows() As String) As String
+        Dim lines As New List(Of String) From {"HEADER", "", String.Join(vbTab, {"盤", "線番", "線種", "線径", "色", "器具", "端子", "ページ", "キー", "シート", "配置アドレス"}), "", ""}
+        For Each r In rows
+            lines.Add(String.Join(vbTab, r.Split(","c).Select(Function(x) """" & x & """")))
+        Next
+        IO.File.WriteAllLines(szPath, lines)
+        Return szPath
+    End Function
+
+    ' 開く(O) メニューでリストファイルを読み込む
+    Sub LoadList(ByVal f As Form1, ByVal szDir As String, ByVal ParamArray rows() As String)
+        Answer(ChooseFile(MakeList(IO.Path.Combine(szDir, "list.txt"), rows)))
+        f.mnuOpenFile_Click(Nothing, EventArgs.Empty)
+        AssertAllAnswered()
+    End Sub
+
+    ' グリッドの全行を "値|値|…" の行で返す
+    Function GridText(ByVal g As DataGridView) As String
+        Dim rows As New List(Of String)
+        For r As Integer = 0 To g.RowCount - 1
+            Dim nRow As Integer = r
+            rows.Add(String.Join("|", Enumerable.Range(0, g.ColumnCount).Select(Function(c) CStr(g(c, nRow).Value))))
+        Next
+        Return String.Join(vbLf, rows)
+    End Function
+
+    ' フォルダ以下の全ファイルを "相対パス=内容" で返す（改行は /、TAB は >）
+    Function FilesText(ByVal szDir As String) As String
+        Return String.Join(vbLf, IO.Directory.GetFiles(szDir, "*", IO.SearchOption.AllDirectories).OrderBy(Function(x) x, StringComparer.Ordinal).Select(Function(x) x.Substring(szDir.Length + 1) & "=" & IO.File.ReadAllText(x).Replace(vbCrLf, "/").Replace(vbTab, ">")))
+    End Function
+
+    ' 一時フォルダ
+    Function NewTempDir() As String
+        Dim szDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "norlaria-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(szDir)
+        Return szDir
+    End Function
+
+    ' 設定を既定に戻す（テストクラスごとに最初に呼ぶ）
     Sub DeleteSettings()
         Try
             DeleteSetting("Ixvidex", "ACAD-HotMarker")
@@ -123,7 +163,7 @@ Module TestHelper
         Do
             Threading.Thread.Sleep(50)
             Try
-                Dim frm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault()
+                Dim frm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.IsHandleCreated And Not x.IsDisposed)
                 ' 投げた Tick が閉じた画面とともに消えても、0.5 秒後には投げ直す
                 If frm IsNot Nothing AndAlso (Now - l_dtTickPosted).TotalMilliseconds > 500 AndAlso frm.IsHandleCreated Then
                     l_dtTickPosted = Now
@@ -136,11 +176,14 @@ Module TestHelper
 
     Private Sub Tick()
         l_dtTickPosted = Nothing
+        ' 同じ画面が再び開かれることもある（ファイルダイアログ）ので、閉じた画面は忘れる
+        l_lstDone.RemoveAll(Function(x) Not x.Visible)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Visible Or l_lstDone.Contains(f) Then Continue For
             If l_qAnswer.Count > 0 AndAlso l_qAnswer.Peek()(f) Then
                 l_qAnswer.Dequeue()
                 l_lstDone.Add(f)
+                l_dtUnexpected = Nothing
                 Exit For
             End If
             ' 答えのないダイアログ（モーダル）は 5 秒で閉じ、テストを止めない
@@ -149,8 +192,12 @@ Module TestHelper
                 If (Now - l_dtUnexpected).TotalSeconds > 5 Then
                     Messages.Add("(unexpected " & f.GetType().Name & ")")
                     l_dtUnexpected = Nothing
-                    f.DialogResult = DialogResult.Cancel
-                    f.Close()
+                    If f.GetType().Name = "DialogForm" Then
+                        GetField(GetField(f, "owner"), "cancelButton").PerformClick()
+                    Else
+                        f.DialogResult = DialogResult.Cancel
+                        f.Close()
+                    End If
                 End If
             End If
         Next
