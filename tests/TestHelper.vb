@@ -34,6 +34,8 @@ Module TestHelper
     ' メイン画面を開く。szList はコマンドラインで渡すリストファイル
     Function OpenMainWindow(Optional ByVal szList As String = Nothing) As Form1
         BehindLicence()
+        ' 新しく起動したときと同じく、前回の出力先はない
+        bPrevExecute = False
         Dim args As New List(Of String) From {"NORLARIA.exe"}
         If szList IsNot Nothing Then args.Add(szList)
         mono_runtime_set_main_args(args.Count, args.ToArray())
