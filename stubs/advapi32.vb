@@ -28,7 +28,9 @@ Module Advapi32
         End Select
         szKey = szKey & "\" & DnkVBTool.RTrim0(lpSubKey).Trim("\"c)
         If String.Compare(szKey, KEY_CURRENTVERSION, True) <> 0 Then
-            If OpenKey(szKey) Is Nothing Then Return ERROR_FILE_NOT_FOUND
+            Dim key As Microsoft.Win32.RegistryKey = OpenKey(szKey)
+            If key Is Nothing Then Return ERROR_FILE_NOT_FOUND
+            key.Close()
         End If
         l_nNextHandle += 1
         l_dicKey(l_nNextHandle) = szKey

@@ -30,7 +30,7 @@ Public Class EditTests
 
     ' 右クリックメニュー・ツールバーの項目をクリックしたときの ItemClicked
     Private Sub ItemClicked(ByVal szHandler As String, ByVal item As ToolStripItem)
-        GetType(Form1).GetMethod(szHandler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(m_form, {Nothing, New ToolStripItemClickedEventArgs(item)})
+        RaiseHandler(m_form, szHandler, New ToolStripItemClickedEventArgs(item))
     End Sub
 
     Private Function Row(ByVal r As Integer) As String
@@ -160,10 +160,9 @@ Public Class EditTests
         m_form.ZenkakumojiToolStripMenuItem.PerformClick()
         Assert.Equal("0", GetSetting("Ixvidex", "ACAD-HotMarker", "zenkakumoji", ""))
         ' 段数ラベルのダブルクリックで 3段→なし→2段
-        Dim dbl As Reflection.MethodInfo = GetType(Form1).GetMethod("Label2_DoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        dbl.Invoke(m_form, {Nothing, EventArgs.Empty})
+        RaiseHandler(m_form, "Label2_DoubleClick", EventArgs.Empty)
         Assert.Equal("(段数なし)", m_form.Label2.Text)
-        dbl.Invoke(m_form, {Nothing, EventArgs.Empty})
+        RaiseHandler(m_form, "Label2_DoubleClick", EventArgs.Empty)
         Assert.Equal("(2段書き)", m_form.Label2.Text)
         GetReg()
         Assert.Equal({1, 2000, 1}, {g_nDan, g_nFileMaxLines, g_nFileFormat})
@@ -173,11 +172,10 @@ Public Class EditTests
     Sub MultiplyDeviceCounts()
         m_form.SSTab1.SelectedIndex = 1
         Dim g As DataGridView = m_form.DataGridView3
-        Dim leave As Reflection.MethodInfo = GetType(Form1).GetMethod("Num1_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         For Each sz In {"0", "12", "x"}
             m_form.Num1.Text = sz
             Answer(Reply(DialogResult.OK))
-            leave.Invoke(m_form, {Nothing, EventArgs.Empty})
+            RaiseHandler(m_form, "Num1_Leave", EventArgs.Empty)
         Next
         Assert.Equal({"０、または、負数は入力できません", "数値は一桁にしてください", "数値として認識できない文字が含まれています"}, Messages)
         g(2, 1).Value = 100
@@ -189,19 +187,17 @@ Public Class EditTests
 
     <Fact>
     Sub GridHeaderKeysAndBan()
-        Dim click As Reflection.MethodInfo = GetType(Form1).GetMethod("DataGridView2_ColumnHeaderMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        click.Invoke(m_form, {Nothing, New DataGridViewCellMouseEventArgs(5, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))})
+        RaiseHandler(m_form, "DataGridView2_ColumnHeaderMouseClick", New DataGridViewCellMouseEventArgs(5, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
         Assert.Equal(3, m_grid.SelectedCells.Count)
         Assert.True(m_grid.SelectedCells.Cast(Of DataGridViewCell).All(Function(c) c.ColumnIndex = 5))
         ' 盤を変えると行データの盤も変わる
         m_grid(0, 1).Value = "P9"
         Assert.Equal("P9", m_grid.Rows(1).Tag.Ban)
         ' 個数は数字だけ、線番は全角を断る
-        Dim key As Reflection.MethodInfo = GetType(Form1).GetMethod("TextBox_keyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Dim Typed = Function(col As Integer, c As Char) As Boolean
                         m_grid.CurrentCell = m_grid(col, 0)
                         Dim e As New KeyPressEventArgs(c)
-                        key.Invoke(m_form, {Nothing, e})
+                        RaiseHandler(m_form, "TextBox_keyPress", e)
                         Return Not e.Handled
                     End Function
         Assert.Equal({True, False, False, True, False}, {Typed(7, "5"c), Typed(7, "a"c), Typed(7, "５"c), Typed(2, "a"c), Typed(2, "あ"c)})
@@ -232,11 +228,8 @@ Public Class VersionTests
         Dim szDir As String = NewTempDir()
         Dim f As Form1 = OpenMainWindow()
         Try
-            LoadList(f, szDir, "PANEL-A01,1,IV,2,黒,CB1,1,1,,S1,", "PANEL-A02,2,IV,2,黒,CB1,1,1,,S1,")
-            IO.Directory.CreateDirectory(IO.Path.Combine(szDir, "OUT"))
-            Answer(ChooseFile(IO.Path.Combine(szDir, "OUT", "CTK")), Reply(DialogResult.OK))
-            f.mnuOut_Click(Nothing, EventArgs.Empty)
-            Assert.Equal("PANEL-A0.001/CTK.lst200.Tub=1>2/" & vbLf & "PANEL-A0.002/CTK.lst200.Tub=2>2/", FilesText(IO.Path.Combine(szDir, "OUT")))
+            Dim szOut As String = OutputTube(f, szDir, "PANEL-A01,1,IV,2,黒,CB1,1,1,,S1,", "PANEL-A02,2,IV,2,黒,CB1,1,1,,S1,")
+            Assert.Equal("PANEL-A0.001/CTK.lst200.Tub=1>2/" & vbLf & "PANEL-A0.002/CTK.lst200.Tub=2>2/", FilesText(szOut))
         Finally
             CloseMainWindow(f)
             IO.Directory.Delete(szDir, True)
@@ -255,11 +248,8 @@ Public Class VersionTests
             f = OpenMainWindow()
             Assert.Equal("チューブマーカーリンクプログラム", f.Text)
             Assert.Equal(5, f._mnuCustom1_3.DropDownItems.Count)
-            LoadList(f, szDir, "PANEL-A01,1,IV,2,黒,CB1,1,1,,S1,", "PANEL-A02,2,IV,2,黒,CB1,1,1,,S1,")
-            IO.Directory.CreateDirectory(IO.Path.Combine(szDir, "OUT"))
-            Answer(ChooseFile(IO.Path.Combine(szDir, "OUT", "CTK")), Reply(DialogResult.OK))
-            f.mnuOut_Click(Nothing, EventArgs.Empty)
-            Assert.Equal({"PANEL-A01", "PANEL-A02"}, IO.Directory.GetDirectories(IO.Path.Combine(szDir, "OUT")).Select(Function(x) IO.Path.GetFileName(x)).OrderBy(Function(x) x).ToArray())
+            Dim szOut As String = OutputTube(f, szDir, "PANEL-A01,1,IV,2,黒,CB1,1,1,,S1,", "PANEL-A02,2,IV,2,黒,CB1,1,1,,S1,")
+            Assert.Equal({"PANEL-A01", "PANEL-A02"}, IO.Directory.GetDirectories(szOut).Select(Function(x) IO.Path.GetFileName(x)).OrderBy(Function(x) x).ToArray())
         Finally
             If f IsNot Nothing Then CloseMainWindow(f)
             Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Ixvidex\ACAD-DENKI")

@@ -73,6 +73,21 @@ Module TestHelper
         AssertAllAnswered()
     End Sub
 
+    ' 画面のイベント（Private の Handles）を、利用者の操作と同じ引数で起こす
+    Sub RaiseHandler(ByVal f As Form1, ByVal szHandler As String, ByVal e As EventArgs)
+        GetType(Form1).GetMethod(szHandler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, e})
+    End Sub
+
+    ' 盤のリストを読み込み、OUT/CTK へチューブ出力して OUT を返す
+    Function OutputTube(ByVal f As Form1, ByVal szDir As String, ByVal ParamArray rows() As String) As String
+        Dim szOut As String = IO.Path.Combine(szDir, "OUT")
+        LoadList(f, szDir, rows)
+        IO.Directory.CreateDirectory(szOut)
+        Answer(ChooseFile(IO.Path.Combine(szOut, "CTK")), Reply(DialogResult.OK))
+        f.mnuOut_Click(Nothing, EventArgs.Empty)
+        Return szOut
+    End Function
+
     ' グリッドの全行を "値|値|…" の行で返す
     Function GridText(ByVal g As DataGridView) As String
         Dim rows As New List(Of String)
