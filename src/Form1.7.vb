@@ -310,9 +310,8 @@ Inherits System.Windows.Forms.Form
 		mnuSort.Enabled = bEnable
 		mnuNotepad.Enabled = bEnable
 		
-		' Items 2 and 11 are not toggled. These indexes must follow the toolbar layout.
-		Toolbar1.Items.Item(0).Enabled = bEnable 'ファイル出力
-		Toolbar1.Items.Item(1).Enabled = bEnable
+		' Items 0 (開く), 2 and 11 are not toggled. These indexes must follow the toolbar layout.
+		Toolbar1.Items.Item(1).Enabled = bEnable 'ファイル出力
 		Toolbar1.Items.Item(3).Enabled = bEnable 'カット
 		Toolbar1.Items.Item(4).Enabled = bEnable 'コピー
 		Toolbar1.Items.Item(5).Enabled = bEnable 'ペースト

@@ -43,6 +43,19 @@ Public Class LoadTests
         Assert.Equal(New System.Drawing.Rectangle(20, 30, 700, 500), m_form.Bounds)
         Assert.Equal("チューブ", m_form.SSTab1.SelectedTab.Text)
         Assert.False(m_form.mnuOut.Enabled)
+        ' ツールバーの 開く は空のタブでも使え、出力はデータが入るまで使えない
+        m_form.SSTab1.SelectedIndex = 1
+        Assert.True(m_form.Toolbar1.Items(0).Enabled)
+        Assert.False(m_form.Toolbar1.Items(1).Enabled)
+        Answer(ChooseFile(MakeList(IO.Path.Combine(m_szDir, "list.txt"), "P1,1,IV,1.25,黒,TB1,1,1,,S1,")))
+        ' マウスで押す（PerformClick は ItemClicked を起こさない）
+        Dim r As System.Drawing.Rectangle = m_form.Toolbar1.Items(0).Bounds
+        For Each szOn In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+            GetType(ToolStrip).GetMethod(szOn, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(m_form.Toolbar1, {New MouseEventArgs(MouseButtons.Left, 1, r.X + 4, r.Y + 4, 0)})
+        Next
+        AssertAllAnswered()
+        Assert.True(m_form.Toolbar1.Items(1).Enabled)
+        Assert.True(m_form.mnuOut.Enabled)
     End Sub
 
     <Fact>
