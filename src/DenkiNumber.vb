@@ -54,7 +54,7 @@ Module DenkiNumber
 			Exit Function
 		End If
 		
-		If Right(path, 1) <> "" Then
+		If Right(path, 1) <> "\" Then
 			path = path & "\"
 		End If
 		If DnkVBTool.searchFolder(path) = False Then
@@ -62,7 +62,7 @@ Module DenkiNumber
 			Exit Function
 		End If
 		
-		If Right(path, 1) <> "" Then
+		If Right(path, 1) <> "\" Then
 			path = path & "\"
 		End If
 		fullDllPath = Trim(path) & "Ixvidex\DenkiNum.dll"

@@ -146,10 +146,9 @@ Module DnkVBTool
             sp = 1
             ep = 0
             For i As Integer = 1 To iCount
-                ' The width counts UTF-16 bytes, which is two per character here, not the code
-                ' page 932 bytes that LenB counts. With nSize 5, "ABC" yields "AB" and totalBSize
-                ' 4.
-                nSpace = System.Text.Encoding.Unicode.GetByteCount(item, i - 1, 1)
+                ' The width counts code page 932 bytes as LenB does. With nSize 5, "ABC" yields
+                ' "ABC" and totalBSize 3.
+                nSpace = LenB(Mid(item, i, 1))
                 If totalBSize + nSpace > nSize Then Exit For
                 ep = i
                 totalBSize += nSpace
@@ -163,7 +162,7 @@ Module DnkVBTool
         If bFillSpace = True Then
             If nSize > totalBSize Then
                 ' Padding appends nSize minus the counted bytes as spaces. "ABC" with nSize 5 gets
-                ' one space, and "AB" with nSize 8 gets four.
+                ' two spaces, and "AB" with nSize 8 gets six.
                 result &= Space(nSize - totalBSize)
             End If
         End If
@@ -195,9 +194,9 @@ Module DnkVBTool
             Dim nSpace As Integer
             sp = iCount + 1
             ep = iCount
-            ' Scans from the end, so the kept part is a suffix: "ABC" with nSize 4 yields "BC".
+            ' Scans from the end, so the kept part is a suffix: "ABC" with nSize 2 yields "BC".
             For i As Integer = iCount To 1 Step -1
-                nSpace = System.Text.Encoding.Unicode.GetByteCount(item, i - 1, 1)
+                nSpace = LenB(Mid(item, i, 1))
                 If totalBSize + nSpace > nSize Then Exit For
                 sp = i
                 totalBSize += nSpace
@@ -749,8 +748,8 @@ DONE:
         Dim i As Short
         Dim nNext As Integer
         For i = 1 To nRetry
-            ' The last argument makes CopyFile fail rather than overwrite an existing tfname.
-            nNext = CopyFile(ffname & Chr(0), tfname & Chr(0), 1)
+            ' The last argument lets CopyFile overwrite an existing tfname.
+            nNext = CopyFile(ffname & Chr(0), tfname & Chr(0), 0)
             If nNext Then Exit For
         Next i
 
@@ -1245,7 +1244,8 @@ SHOW_MSG:
         Dim wparam As Integer
         Dim ret As Integer
         Dim hnd As Integer
-        hnd = CCombo.Handle.ToInt32
+        ' The text is held by the combo box's edit child window.
+        hnd = GetWindow(CCombo.Handle.ToInt32, GW_CHILD)
         wparam = EM_SETREADONLY
         ret = SendMessage(hnd, wparam, CType(IIf(flg, 1, 0), Integer), 0)
 

@@ -112,6 +112,9 @@ Partial Friend Class Form1
         CommonDialog1Open.Filter = "全てのファイル(*.*)|*.*;*.*"
         CommonDialog1Open.ShowDialog()
         szBuffer = CommonDialog1Open.FileName
+        ' FileName holds only the first of several chosen files, so they are joined here into the
+        ' folder-and-names form below.
+        If CommonDialog1Open.FileNames.Length > 1 Then szBuffer = System.IO.Path.GetDirectoryName(szBuffer) & vbNullChar & String.Join(vbNullChar, CommonDialog1Open.FileNames.Select(AddressOf System.IO.Path.GetFileName))
         ' FileName is cleared before the dialog opens, so cancelling gives an empty buffer and
         ' nCount 0.
         If szBuffer = "" Then

@@ -327,6 +327,7 @@ Partial Friend Class Form1
             GetMatrixValue(DataGridView1, nSSRow, 1, senban)
             GetMatrixValue(DataGridView1, nSSRow, 8, szSensyu)
             GetMatrixValue(DataGridView1, nSSRow, 3, szSenkei)
+            szSenkei = MakeSenkeiString(szSenkei)
             If IsIgnoreSenban(senban) Then
                 nSSRow += 1
                 If nSSRow > l_nSS1LastRow Then Exit Do      ' シート(=束)の最後？

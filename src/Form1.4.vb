@@ -271,7 +271,8 @@ Exit_MakeSS:
         gridView.Rows.Remove(gridView.CurrentRow)
 
 		NumberRow(gridView)
-		If nddx = True Then
+		' After the last row is removed there is no current row to select.
+		If nddx = True And gridView.CurrentRow IsNot Nothing Then
 			gridView.Rows(gridView.CurrentRow.Index).Selected = True
 		End If
 	End Sub
@@ -294,14 +295,15 @@ Exit_MakeSS:
         '選択行数(dCnt)の取得
         Dim dCnt As Integer
         dCnt = gridView.SelectedCells.OfType(Of DataGridViewCell)().Select(Function(x) x.RowIndex).Distinct().Count()
+        Dim SelectRows As List(Of Integer) = gridView.SelectedCells.OfType(Of DataGridViewCell)().Select(Function(x) x.RowIndex).Distinct().OrderByDescending(Function(x) x).ToList()
         Dim dgx, dgy As Integer
         dgy = c.RowIndex
         dgx = c.ColumnIndex
 
         '選択行に１件でもデータがある場合（非表示列分、数を減じる）
         Dim FLG As Boolean
-        ' The rows removed are the dCnt consecutive rows starting at the top-left cell's row.
-        For dln = dgy To dCnt + dgy - 1
+        ' The rows removed are the selected rows, even when they are not adjacent.
+        For Each dln In SelectRows
             For i = 0 To gridView.ColumnCount - mj - 1
                 GetMatrixValue(gridView, dln, i, szText)
                 If szText <> "" Then
@@ -325,7 +327,7 @@ Exit_MakeSS:
             End If
         Next
         ' Rows are removed bottom-up so the indexes still to be removed do not shift.
-        For dln = dgy + dCnt - 1 To dgy Step -1
+        For Each dln In SelectRows
             gridView.Rows.RemoveAt(dln)
         Next dln
 

@@ -113,13 +113,20 @@ L0:
         Exit Function
 
 L1:
-        ' Error 61 is disk full. It stops output and the function returns 1.
+        If l_bOK Then
+            FileSystem.FileClose(1)
+            l_bOK = False
+        End If
+
+        ' Error 61 is disk full. Any error stops output and the function returns 1.
         If (Err.Number = 61) Then
             MsgBox("ディスク容量が足りません。ファイル出力を中断します" + vbCrLf + "OKを押してください")
             Err.Clear()
             GoTo L0
         End If
+        MsgBox("ファイルの出力に失敗しました")
         Err.Clear()
+        GoTo L0
 
     End Function
 
@@ -329,12 +336,19 @@ L0:
         Exit Function
 
 L1:
+        If l_bOK Then
+            FileSystem.FileClose(1)
+            l_bOK = False
+        End If
+
         If (Err.Number = 61) Then
             MsgBox("ディスク容量が足りません。ファイル出力を中断します" + vbCrLf + "OKを押してください")
             Err.Clear()
             GoTo L0
         End If
+        MsgBox("ファイルの出力に失敗しました")
         Err.Clear()
+        GoTo L0
     End Function
 
     Private Function WriteKiguData() As Short
@@ -455,10 +469,12 @@ L1:
             Err.Clear()
             GoTo L0
         End If
+        MsgBox("ファイルの出力に失敗しました")
         Err.Clear()
+        GoTo L0
     End Function
 
-    Private Sub SaveTubeData(ByVal bSaveOk As Boolean)
+    Private Sub SaveTubeData(ByRef bSaveOk As Boolean)
         Dim l_nColFound As Short
         Dim strCol As String
         Dim nColDefWidth As Integer
@@ -518,7 +534,7 @@ L1:
             Else
                 DenkiSortSS2_7178()
             End If
-            WriteTubeData1()
+            nRetC = WriteTubeData1()
         Else
             ' ２線、３線
             If g_isBanMode Then
@@ -527,9 +543,10 @@ L1:
             Else
                 DenkiSortSS2_7178()
             End If
-            WriteTubeData23()
+            nRetC = WriteTubeData23()
         End If
-        l_bOutTubeFiles = True
+        ' Only a finished output is offered to the preview.
+        l_bOutTubeFiles = (nRetC = 0)
 
         Me.Text = MyCaption
         Cursor = Cursors.Default
@@ -607,14 +624,13 @@ BadExit:
         ' change.
         DenkiSortSS3(bRQRB)
 
-        WriteKiguData()
-        l_bOutKiguFiles = True
+        l_bOutKiguFiles = (WriteKiguData() = 0)
 
 BadExit:
     End Sub
 
     Private Sub SS3Multiple1Line()
-        Dim l_nNum As Short
+        Dim l_nNum As Integer
         Dim l_szKosu As String = String.Empty
 
         If DataGridView3.CurrentCell.RowIndex > DataGridView3.RowCount - 1 Then
@@ -638,7 +654,7 @@ BadExit:
     End Sub
 
     Private Sub SS3MultiplyPluralLine()
-        Dim l_nNum As Short
+        Dim l_nNum As Integer
         Dim l_nRowIndex As Integer
         Dim l_szKosu As String = String.Empty
 
@@ -658,6 +674,9 @@ BadExit:
             l_nNum = Int(l_sSS3Num * l_nNum)
             If l_nNum = 0 Then
                 l_nNum = 1
+            End If
+            If l_nNum > 999 Then
+                l_nNum = 999
             End If
             SetMatrixValue(DataGridView3, r, 2, l_nNum)
         Next r
@@ -755,7 +774,7 @@ BadExit:
         Dim l_nStart As Integer
         Dim l_nEnd As Integer
         Dim l_nLine As Integer
-        Dim l_nNum As Short
+        Dim l_nNum As Integer
         Dim l_szKosu As String = String.Empty
         Dim l_szErrMsg As String
         Dim l_nSelectedCnt As Integer = DataGridView3.SelectedCells.OfType(Of DataGridViewCell).Select(Function(x) x.RowIndex).Distinct.Count
@@ -790,8 +809,7 @@ BadExit:
         For l_nLine = l_nStart To l_nEnd
             GetMatrixValue(DataGridView3, l_nLine, 2, l_szKosu)
             l_nNum = Val(l_szKosu)
-            ' l_nNum is a Short, so the product must stay within Short range before the 999 cap
-            ' applies.
+            ' l_nNum is an Integer, so a product above the Short range still reaches the 999 cap.
             l_nNum = Int(l_sSS3Num * l_nNum)
             If l_nNum = 0 Then
                 l_nNum = 1

@@ -82,8 +82,12 @@ Partial Friend Class Form1
                 bRet = True
                 SaveTubeData(bRet)
                 ' SaveTubeData clears bRet on failure; the sub then returns with the grid in its
-                ' sorted order.
-                If Not bRet Then Exit Sub
+                ' sorted order, once the wait message and the work file are gone.
+                If Not bRet Then
+                    WaitMessage(False)
+                    If i > 0 Then FileDelete(szTemp, 1)
+                    Exit Sub
+                End If
 
                 If g_isBanMode Then
                     ' 図面形式の場合
@@ -544,7 +548,8 @@ Partial Friend Class Form1
         l_nLastTag = 0
         ' この処理がないと、編集後に選択を全部解除しても貼り付けないと思わないと貼り付けられない。
         ' 行ヘッダにフォーカス移してコピーだと複数行を範囲選択にできない。
-        Dim SelectRows As IEnumerable(Of Integer) = gridView.SelectedCells.OfType(Of DataGridViewCell)().[Select](Function(x) x.RowIndex).Distinct()
+        ' The rows are read once here, before the mode switch below clears the selection.
+        Dim SelectRows As IEnumerable(Of Integer) = gridView.SelectedCells.OfType(Of DataGridViewCell)().[Select](Function(x) x.RowIndex).Distinct().ToList()
         nSelectFirstRow = False
         If SelectRows.Count() > 0 Then
             ' Only a contiguous block of rows is copied, e.g. rows 2, 3 and 5 give 5 - 2 = 3

@@ -136,6 +136,7 @@ Inherits System.Windows.Forms.Form
 				' The dialog receives the loaded row count through Tag.
 				f.Tag = DataGridView1.RowCount
 				f.ShowDialog()
+				f.Dispose()
 				
 				' The dialog may change g_isBanModeReg. Grid 2 is rebuilt only when the value
 				' actually changed.
@@ -152,6 +153,7 @@ Inherits System.Windows.Forms.Form
 				
 				Dim f As New frmDan
 				f.ShowDialog()
+				f.Dispose()
 				
 				' InitDan is run only when the dialog changed g_nDan.
 				If nDanPrev <> g_nDan Then
@@ -164,6 +166,7 @@ Inherits System.Windows.Forms.Form
 				
 				Dim f As New frmGyou
 				f.ShowDialog()
+				f.Dispose()
 				
 		End Select
 		
@@ -276,7 +279,7 @@ Inherits System.Windows.Forms.Form
 		ConfirmTerm = False
 		
 		' Returns True only when the user presses OK.
-		nRet = MsgBox("終了してよろしいですか？", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, Nothing)
+		nRet = MsgBox("終了してよろしいですか？", MsgBoxStyle.OkCancel Or MsgBoxStyle.Question, Nothing)
 		If nRet = MsgBoxResult.Ok Then
 			
 			ConfirmTerm = True
@@ -532,7 +535,7 @@ Inherits System.Windows.Forms.Form
 		' データが存在する場合は確認する
 		If Me.DataGridView1.RowCount > 0 Then
 			
-			nRet = MsgBox("既存のデータを破棄しますか？", MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, Nothing)
+			nRet = MsgBox("既存のデータを破棄しますか？", MsgBoxStyle.OkCancel Or MsgBoxStyle.Question, Nothing)
 			If nRet = MsgBoxResult.Cancel Then Exit Sub
 			
 		End If
@@ -772,6 +775,7 @@ Inherits System.Windows.Forms.Form
 		
 		Return i
 hErr:
+		FileClose(1)
 		If isNeedMsgBox Then
 			MsgBox("ファイルの出力に失敗しました")
 		End If
@@ -801,7 +805,7 @@ hErr:
 				Continue While
 			End If
 			r += 1
-			If gridView.RowCount < r Then
+			If gridView.RowCount <= r Then
 				gridView.RowCount = r + 1000
 			End If
 			For c = 0 To gridView.ColumnCount - 1
@@ -891,8 +895,8 @@ hErr:
 						Loop
 						If iCol <= gridView.Columns.Count - 1 Then
 							With gridView.Item(iCol, iRow)
-								' Removes the leading vbLf that ClipboardValues leaves on each
-								' line after the first.
+								' ClipboardValues already splits the lines, so no vbLf is left to
+								' remove here.
 								If iCol = 0 Then
 									'先頭列だったら改行文字を除去
 									.Value = Replace(dictValues(inRow)(inCol), vbLf, "")
@@ -964,10 +968,9 @@ hErr:
 	'貼り付け元の分で文字列（改行文字）分解は元々ここでしてるが、
 	'複数選択の場合に貼り付け先も文字列（改行文字）分解する必要あり。
 	Private Function ClipboardValues(ByVal clipboardvalue As String) As Dictionary(Of Integer, Dictionary(Of Integer, String))
-		' String.Split takes a Char array here, so only the first character of NewLine (vbCr) is
-		' used as the separator. Every line after the first therefore starts with vbLf, which
-		' Paste strips when the value lands in grid column 0.
-		Dim copiedLines() As String = clipboardvalue.Split(Environment.NewLine)
+		' Lines end with CR+LF or LF alone. A line break after the last line starts no new row.
+		Dim copiedLines() As String = clipboardvalue.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.None)
+		If copiedLines.Length > 1 AndAlso copiedLines(copiedLines.Length - 1) = "" Then ReDim Preserve copiedLines(copiedLines.Length - 2)
 		Dim copiedValues As New Dictionary(Of Integer, Dictionary(Of Integer, String))
 		
 		For r As Integer = 0 To copiedLines.Length - 1

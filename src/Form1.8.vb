@@ -131,12 +131,12 @@ Partial Friend Class Form1
 
     Private Sub DataGridView2_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridView2.KeyDown
 
-        Call SubKeyDown(e.Shift, e.KeyCode)
+        Call SubKeyDown(e.KeyCode, e.KeyData \ &H10000)
     End Sub
 
 	Private Sub DataGridView3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridView3.KeyDown
 		
-        Call SubKeyDown(e.Shift, e.KeyCode)
+        Call SubKeyDown(e.KeyCode, e.KeyData \ &H10000)
 
     End Sub
 
@@ -275,6 +275,7 @@ Partial Friend Class Form1
         Dim nPartsMax As Integer
         Dim Parts() As String
         Dim WkBuf() As String
+        Dim WkTag() As Object
         Dim BufIndex As Integer
         Dim Kosuu As Integer
         Dim JJ As Integer
@@ -334,11 +335,14 @@ Partial Friend Class Form1
 
                 Kosuu = j - i + 1
                 ReDim WkBuf(0 To Kosuu - 1)
+                ReDim WkTag(0 To Kosuu - 1)
                 BufIndex = 0
                 For k = 0 To M - 1
                     For l = i To j
                         szKey2 = GetTM(DataGridView2, l, 2)
                         If Parts(k) = szKey2 Then
+                            ' The row data goes with the row's values.
+                            WkTag(BufIndex) = .Rows(l).Tag
                             WkBuf(BufIndex) = ""
                             For JJ = 0 To .ColumnCount - 1
                                 WkBuf(BufIndex) = WkBuf(BufIndex) & GetTM(DataGridView2, l, JJ) & TB
@@ -352,9 +356,10 @@ Partial Friend Class Form1
                 Next k
                 For k = 0 To Kosuu - 1
                     For l = 0 To .ColumnCount - 1
-                        szTemp = strPart2(TB, WkBuf(k), l - 1, False)
-                        .Text = szTemp
+                        szTemp = strPart2(TB, WkBuf(k), l, False)
+                        DataGridView2(l, i + k).Value = szTemp
                     Next l
+                    .Rows(i + k).Tag = WkTag(k)
                 Next k
                 i = j
             Next i
@@ -366,6 +371,7 @@ Partial Friend Class Form1
         Dim i, j, K, l As Integer
         Dim arySortTag() As String
         Dim aryTemp2() As String
+        Dim aryTag() As Object
         Dim M As Integer
         Dim n As Integer
         Dim szKey As String
@@ -419,9 +425,12 @@ Partial Friend Class Form1
                     ' The group is buffered in full before writing back, because writing row i + K
                     ' in place would overwrite rows not yet read.
                     ReDim aryTemp2(0 To n - 1)
+                    ReDim aryTag(0 To n - 1)
                     For K = 0 To n - 1
                         ' CShort limits source rows to 32767.
                         nSrcRow = CShort(strPart2(TB, arySortTag(K), 1, False))
+                        ' The row data goes with the row's values.
+                        aryTag(K) = .Rows(nSrcRow).Tag
                         For l = 0 To .ColumnCount - 1
                             aryTemp2(K) = aryTemp2(K) & CStr(DataGridView2(l, nSrcRow).Value) & TB
                         Next l
@@ -430,6 +439,7 @@ Partial Friend Class Form1
                         For l = 0 To .ColumnCount - 1
                             DataGridView2(l, i + K).Value = strPart2(TB, aryTemp2(K), l, False)
                         Next l
+                        .Rows(i + K).Tag = aryTag(K)
                     Next K
                 End If
                 i = j

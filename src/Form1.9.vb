@@ -191,6 +191,7 @@ Partial Friend Class Form1
             ' Caps typed text at 60 characters.
             tf.MaxLength = 60
         End If
+        RemoveHandler (CType(e.Control, TextBox)).KeyPress, AddressOf TextBox_keyPress1
         AddHandler (CType(e.Control, TextBox)).KeyPress, AddressOf TextBox_keyPress1
     End Sub
 

@@ -35,7 +35,7 @@ Public Class FrmNameOutFolder
             ' Exit For leaves drv on the drive that matched, so its readiness is checked here.
             If drv.isready Then
                 '=== ドライブの情報が準備できている場合 ===
-                l_szDrvListDrive = chkDrvA + ":"
+                l_szDrvListDrive = chkDrvA
             Else
                 Call MsgBox("ドライブ" + chkDrvA + "は準備ができていないか、壊れています" + vbCrLf + "確認してください")
             End If
@@ -155,7 +155,8 @@ L4:         Call MsgBox("フロッピーメディアが準備されていませ�
                 szOutFile = buObj(nCount - 1)
             End If
             bExecute = True
-            szPrevPath = dlg.FileName
+            ' Like the start-up path, the folder is kept without its drive and file name.
+            szPrevPath = Mid(szOutFolder, Len(buObj(0)) + 1)
             ' List and CSV names are remembered apart, so each mode proposes its own name.
             If l_bIsCsvOut = False Then szPrevFile = szOutFile Else szPrevCsvFile = szOutFile
             szOutFolder = szOutFolder + "\"

@@ -71,6 +71,11 @@ Public Class EditTests
         SelectCells({6, 0})
         m_form.mnuDelete_Click(Nothing, EventArgs.Empty)
         Assert.Equal("", m_grid(6, 0).Value)
+        ' Ctrl+V で貼り付け。CR+LF 区切りで末尾に改行があっても、その下の行は変わらない
+        Clipboard.SetText("A" & vbTab & "B" & vbCrLf & "C" & vbTab & "D" & vbCrLf)
+        SelectCells({4, 0})
+        RaiseHandler(m_form, "DataGridView2_KeyDown", New KeyEventArgs(Keys.Control Or Keys.V))
+        Assert.Equal({"A", "B", "C", "D", "IV"}, {m_grid(4, 0).Value, m_grid(5, 0).Value, m_grid(4, 1).Value, m_grid(5, 1).Value, m_grid(4, 2).Value})
     End Sub
 
     <Fact>
@@ -88,7 +93,16 @@ Public Class EditTests
         m_form.mnuLineDelete_Click(Nothing, EventArgs.Empty)
         Assert.Equal({"カーソルのある行を削除しても良いですか？"}, Messages)
         Assert.Equal(3, m_grid.RowCount)
-        SelectCells({2, 0}, {2, 1}, {2, 2})
+        ' 離れた行を選ぶと、選んだ行だけを削除
+        Dim szMiddle As String = Row(1)
+        SelectCells({2, 0}, {2, 2})
+        Answer(Reply(DialogResult.OK))
+        m_form.mnuLineDelete_Click(Nothing, EventArgs.Empty)
+        Assert.Equal({szMiddle}, {Row(0)})
+        Assert.Equal(1, m_grid.RowCount)
+        ' 最後の 1 行を行ごと選んで削除
+        m_grid.CurrentCell = m_grid(2, 0)
+        m_grid.Rows(0).Selected = True
         Answer(Reply(DialogResult.OK))
         m_form.mnuLineDelete_Click(Nothing, EventArgs.Empty)
         Assert.Equal(0, m_grid.RowCount)
@@ -178,7 +192,7 @@ Public Class EditTests
             RaiseHandler(m_form, "Num1_Leave", EventArgs.Empty)
         Next
         Assert.Equal({"０、または、負数は入力できません", "数値は一桁にしてください", "数値として認識できない文字が含まれています"}, Messages)
-        g(2, 1).Value = 100
+        g(2, 1).Value = 3000
         g.ClearSelection()
         g(2, 0).Selected = True : g(2, 1).Selected = True
         m_form.CmdKiguMulX.PerformClick()

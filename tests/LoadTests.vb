@@ -78,6 +78,12 @@ Public Class LoadTests
         m_form.mnuOpenFile_Click(Nothing, EventArgs.Empty)
         Assert.Equal({"既存のデータを破棄しますか？"}, Messages)
         Assert.Equal(2, m_form.DataGridView2.RowCount)
+        ' 複数のファイルを選ぶと、すべてを読み込む
+        Dim szB As String = MakeList(IO.Path.Combine(m_szDir, "b.txt"), "P2,5,IV,2,黒,CB1,1,1,,S1,")
+        Answer(Reply(DialogResult.OK), ChooseFile("""" & IO.Path.Combine(m_szDir, "list.txt") & """ """ & szB & """"))
+        m_form.mnuOpenFile_Click(Nothing, EventArgs.Empty)
+        AssertAllAnswered()
+        Assert.Equal("P1|P1|P2", String.Join("|", m_form.DataGridView2.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value)))
     End Sub
 
     <Fact>

@@ -47,6 +47,8 @@ Public Class OutputTests
         Output(Reply(DialogResult.OK))
         Assert.Equal({"ファイル出力終了"}, Messages)
         Assert.Equal("P1/CTK.lst125.Tub=1>2/3>2/" & vbLf & "P2/CTK.lstX12.Tub=2>2/", FilesText(m_szOut))
+        ' 次のダイアログの初期フォルダは、ドライブとファイル名を除いた出力フォルダ
+        Assert.Equal(m_szOut.Replace("/", "\"), szPrevPath)
     End Sub
 
     <Fact>
@@ -65,6 +67,35 @@ Public Class OutputTests
         Output(Reply(DialogResult.OK))
         Assert.Equal("P1/CTK.lst125-1.csv=""1<TB10/2"",""1""/""2<CB1/2"",""1""/" & vbLf &
                      "P1/CTK.lst125.csv=""1<CB1/1"",""1""/""1<TB2/3"",""1""/", FilesText(m_szOut))
+    End Sub
+
+    <Fact>
+    Sub TwoRowLayoutKeepsEachWiresDevicesInNumberOrder()
+        For Each szBanMode In {"1", "0"}
+            SaveSetting("Ixvidex", "ACAD-HotMarker", "BanMode", szBanMode)
+            Open("P1,10,IV,2,黒,CB1,1,1,N1,S1,", "P1,9,IV,2,黒,TB5,2,1,N2,S1,")
+            g_nDan = 1 : g_szSep(0) = "</"
+            Output(Reply(DialogResult.OK))
+            Assert.Equal(If(szBanMode = "1", "P1", "Tube") & "/CTK.lst200.Tub=9<TB5/2>1/10<CB1/1>1/", FilesText(m_szOut))
+            CloseMainWindow(m_form)
+            IO.Directory.Delete(m_szOut, True)
+            IO.Directory.CreateDirectory(m_szOut)
+        Next
+    End Sub
+
+    <Fact>
+    Sub WriteErrorIsReported()
+        Open("P1,1,IV,2,黒,CB1,1,1,,S1,")
+        IO.Directory.CreateDirectory(IO.Path.Combine(m_szOut, "P1", "CTK.lst200.Tub"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(m_szOut, "P1", "CTK.lst.KLB"))
+        For Each nDan In {0, 1}
+            g_nDan = nDan
+            Output(Reply(DialogResult.OK))
+            Assert.Equal({"ファイルの出力に失敗しました"}, Messages)
+        Next
+        m_form.SSTab1.SelectedIndex = 1
+        Output(Reply(DialogResult.OK))
+        Assert.Equal({"ファイルの出力に失敗しました"}, Messages)
     End Sub
 
     <Fact>
