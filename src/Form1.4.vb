@@ -292,9 +292,7 @@ Exit_MakeSS:
         Dim c As DataGridViewCell
         c = GetStartingCell(gridView)
 
-        '選択行数(dCnt)の取得
-        Dim dCnt As Integer
-        dCnt = gridView.SelectedCells.OfType(Of DataGridViewCell)().Select(Function(x) x.RowIndex).Distinct().Count()
+        '選択行(SelectRows)の取得（下から順）
         Dim SelectRows As List(Of Integer) = gridView.SelectedCells.OfType(Of DataGridViewCell)().Select(Function(x) x.RowIndex).Distinct().OrderByDescending(Function(x) x).ToList()
         Dim dgx, dgy As Integer
         dgy = c.RowIndex
