@@ -69,7 +69,7 @@ Partial Friend Class Form1
                         Dim sCompY As String = String.Empty
                         ' A name that matches none of these leaves both strings empty, so that key
                         ' compares equal.
-                        If lstColModifier(i) = "盤" Then
+                        If lstColModifier(i) = STR_BAN Then
                             sCompX = tagRowX.Ban
                             sCompY = tagRowY.Ban
                         ElseIf lstColModifier(i) = STR_PATH Then

@@ -290,7 +290,7 @@ Partial Friend Class Form1
             ' before panel order.
             If isOutMode Then objSortKey.Add(STR_PATH)
 
-            objSortKey.Add("盤")
+            objSortKey.Add(STR_BAN)
             objSortKey.Add(STR_SENBAN)
             objSortKey.Add(STR_SENKEI)
             .Sort(New RowComparer(System.Windows.Forms.SortOrder.Ascending, objSortKey, DataGridView2))
@@ -551,7 +551,7 @@ Partial Friend Class Form1
             '////////////////////////////
             Dim objSortKey As New System.Collections.Generic.List(Of String)
             isAdrsFlg = False
-            objSortKey.Add("盤")
+            objSortKey.Add(STR_BAN)
             ' The address key is used only when the caller asks for it and plate addresses are
             ' shown. Otherwise the compared text is "," followed by col 1.
             If sortIsAdrs And l_bDispPlateAdr Then

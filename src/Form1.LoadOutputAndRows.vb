@@ -246,9 +246,9 @@ Partial Friend Class Form1
 
         ' [ページ] is used only when asked for and the grid has more than the 8 default columns.
         If bUsePage And DataGridView2.ColumnCount >= 9 Then
-            sKeyNames = New List(Of String) From {STR_PAGE, "盤", STR_SENKEI, STR_SENBAN}
+            sKeyNames = New List(Of String) From {STR_PAGE, STR_BAN, STR_SENKEI, STR_SENBAN}
         Else
-            sKeyNames = New List(Of String) From {"盤", STR_SENKEI, STR_SENBAN}
+            sKeyNames = New List(Of String) From {STR_BAN, STR_SENKEI, STR_SENBAN}
         End If
         DataGridView2.Sort(New RowComparer(SortOrder.Ascending, sKeyNames, DataGridView2))
         NumberRow(DataGridView2)
@@ -445,13 +445,13 @@ Partial Friend Class Form1
 
         DataGridView1.ColumnCount = 0
         DataGridView2.ColumnCount = 8
-        sSTR_HEADER(1) = "盤"
+        sSTR_HEADER(1) = STR_BAN
         sSTR_HEADER(2) = STR_ZENSHUSHOKU
         sSTR_HEADER(3) = STR_SENBAN
         sSTR_HEADER(4) = STR_GOSHUSHOKU
         sSTR_HEADER(5) = STR_SENSYU
         sSTR_HEADER(6) = STR_SENKEI
-        sSTR_HEADER(7) = "色"
+        sSTR_HEADER(7) = STR_COLOR
         sSTR_HEADER(8) = STR_NUM
         For i As Integer = 1 To 8
             DataGridView2.Columns(i - 1).HeaderCell.Value = sSTR_HEADER(i)
@@ -459,7 +459,7 @@ Partial Friend Class Form1
             DataGridView2.Columns(i - 1).Width = CInt(DataGridView2.Columns(i - 1).Width / 1.25)
         Next
         DataGridView3.ColumnCount = 4
-        sSTR_HEADER3(1) = "盤"
+        sSTR_HEADER3(1) = STR_BAN
         sSTR_HEADER3(2) = STR_KIGU
         sSTR_HEADER3(3) = STR_NUM
         sSTR_HEADER3(4) = STR_ADDRESS

@@ -504,7 +504,7 @@ L1:
         If MakeFolderList(DataGridView2, l_nColFound, astrBan) = False Then
             ' This call is run again only to move the cursor to the first bad 盤 cell.
             If isOver22() Then
-                getCellValid(DataGridView2, "盤", AddressOf validFolderName)
+                getCellValid(DataGridView2, STR_BAN, AddressOf validFolderName)
                 bSaveOk = False
             End If
             GoTo BadExit
@@ -594,7 +594,7 @@ BadExit:
         Dim bSortOk As Boolean = MakeFolderList(DataGridView3, l_nColFound, astrBan)
 
         If bSortOk = False And isOver22() Then
-            getCellValid(DataGridView3, "盤", AddressOf validFolderName)
+            getCellValid(DataGridView3, STR_BAN, AddressOf validFolderName)
             Exit Sub
         End If
 
@@ -647,8 +647,8 @@ BadExit:
             l_nNum = 1
         End If
         ' The quantity is capped at 999.
-        If l_nNum > 999 Then
-            l_nNum = 999
+        If l_nNum > NUM_KIGU_MAX Then
+            l_nNum = NUM_KIGU_MAX
         End If
         SetMatrixValue(DataGridView3, DataGridView3.CurrentCell.RowIndex, 2, l_nNum)
     End Sub
@@ -675,8 +675,8 @@ BadExit:
             If l_nNum = 0 Then
                 l_nNum = 1
             End If
-            If l_nNum > 999 Then
-                l_nNum = 999
+            If l_nNum > NUM_KIGU_MAX Then
+                l_nNum = NUM_KIGU_MAX
             End If
             SetMatrixValue(DataGridView3, r, 2, l_nNum)
         Next r
@@ -814,8 +814,8 @@ BadExit:
             If l_nNum = 0 Then
                 l_nNum = 1
             End If
-            If l_nNum > 999 Then
-                l_nNum = 999
+            If l_nNum > NUM_KIGU_MAX Then
+                l_nNum = NUM_KIGU_MAX
             End If
             SetMatrixValue(DataGridView3, l_nLine, 2, l_nNum)
         Next l_nLine
