@@ -241,7 +241,7 @@ Exit_MakeSS:
 	Private Sub SSDelete1Line(ByRef gridView As DataGridView)
 		Dim szText As String
 		'１行削除をする（選択行どころか複数行選択しても１行削除になる場合もある）
-		Dim nddx As Boolean
+		Dim bSelected As Boolean
 		Dim i, dCount As Integer
 		szText = ""
 		dCount = 0
@@ -265,14 +265,14 @@ Exit_MakeSS:
 		End If
 
 		'１行選択か複数行選択かの切り替え
-		nddx = gridView.CurrentRow.Selected
+		bSelected = gridView.CurrentRow.Selected
 
         'コレクション(gridView.Rows)から指定された行オブジェクトを削除
         gridView.Rows.Remove(gridView.CurrentRow)
 
 		NumberRow(gridView)
 		' After the last row is removed there is no current row to select.
-		If nddx = True And gridView.CurrentRow IsNot Nothing Then
+		If bSelected = True And gridView.CurrentRow IsNot Nothing Then
 			gridView.Rows(gridView.CurrentRow.Index).Selected = True
 		End If
 	End Sub

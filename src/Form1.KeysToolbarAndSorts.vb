@@ -49,7 +49,7 @@ Partial Friend Class Form1
         Dim bSort As Boolean
         Dim nRow As Integer = Nothing
         Dim nCol As Integer = Nothing
-        Dim Frm2 As New frmSortKigu
+        Dim frmKigu As New frmSortKigu
         Dim bAdrs As Boolean
         Dim bPer As Boolean
 
@@ -62,7 +62,7 @@ Partial Friend Class Form1
                 If frm.getDialogResult = True Then
                     ' The current cell position is saved and then restored to the same index, so
                     ' the cursor stays at that position rather than following its row.
-                    Call GetIndexCurrent(DataGridView2, nCol, nRow)
+                    Call GetIndexCurrent(DataGridView2, nRow, nCol)
                     If g_isBanMode Then
                         bSort = IIf(frm.DialogSortOption <> 0, True, False)
                         Call SortTubeSheet(bSort)
@@ -73,7 +73,7 @@ Partial Friend Class Form1
                         bPer = IIf(frm.DialogSortOption <> 0, True, False)
                         Call SortTubeSenbanKey(bSort, bPer)
                     End If
-                    DataGridView2.CurrentCell = DataGridView2(nRow, nCol)
+                    DataGridView2.CurrentCell = DataGridView2(nCol, nRow)
 
                 End If
             Case 1
@@ -83,14 +83,14 @@ Partial Friend Class Form1
                 ' default.
                 bAdrs = True
                 If l_bDispPlateAdr Then
-                    Frm2.ShowDialog()
-                    If Frm2.getDialogResult = True Then
-                        bAdrs = IIf(Frm2.DialogSortOption > 0, False, True)
+                    frmKigu.ShowDialog()
+                    If frmKigu.getDialogResult = True Then
+                        bAdrs = IIf(frmKigu.DialogSortOption > 0, False, True)
                     End If
                 End If
-                Call GetIndexCurrent(DataGridView3, nCol, nRow)
+                Call GetIndexCurrent(DataGridView3, nRow, nCol)
                 Call DenkiSortSS3(bAdrs)
-                DataGridView3.CurrentCell = DataGridView3(nRow, nCol)
+                DataGridView3.CurrentCell = DataGridView3(nCol, nRow)
         End Select
     End Sub
 

@@ -827,7 +827,7 @@ hErr:
 		
 		Dim i, j As Integer
 		Dim nRowCnt, nColCnt As Integer
-		Dim SS1 As DataGridViewCell
+		Dim rngStart As DataGridViewCell
 		
 		' The fill is a contiguous block from the top-left selected cell, sized by the count of
 		' distinct selected rows and columns. For example, cells in rows 5–6 and columns 2–4 give
@@ -837,13 +837,13 @@ hErr:
 		nColCnt = (From x As DataGridViewCell In gridView.SelectedCells _
 			Select x.ColumnIndex).Distinct.Count
 		
-		SS1 = GetStartingCell(gridView)
+		rngStart = GetStartingCell(gridView)
 		
 		For i = 0 To nRowCnt - 1
 			
 			For j = 0 To nColCnt - 1
 				
-				gridView.Item(j + SS1.ColumnIndex, i + SS1.RowIndex).Value = szString
+				gridView.Item(j + rngStart.ColumnIndex, i + rngStart.RowIndex).Value = szString
 				
 			Next j
 			

@@ -686,7 +686,7 @@ BadExit:
     Private Function CheckData(ByVal gridView As DataGridView) As Short
         Dim l_lChk As Single
         Dim l_szBuf As String
-        Dim nColor As Short
+        Dim nGrid As Short
         Dim szBuf As String = String.Empty
         Dim l_bIsError As Boolean
         Dim l_szBuf2 As String = String.Empty
@@ -698,20 +698,20 @@ BadExit:
 
         Dim lColIdx As Integer
         Dim l_bExistData As Boolean = False
-        Dim onip As String = String.Empty
+        Dim szCell As String = String.Empty
 
         ' A grid tag of 2 selects the tube grid, where the wire gauge in column 5 must be
         ' non-blank. Other grids need a non-zero quantity in column 2.
-        nColor = Val(gridView.Tag)
-        Dim nCheckCol As Integer = IIf(nColor = 2, 3, 1)
-        Dim nCellCol As Integer = IIf(nColor = 2, 5, 2)
+        nGrid = Val(gridView.Tag)
+        Dim nCheckCol As Integer = IIf(nGrid = 2, 3, 1)
+        Dim nCellCol As Integer = IIf(nGrid = 2, 5, 2)
         For r As Integer = 0 To gridView.RowCount - 1
             Dim rowTag As TagRowSS2Info = CType(gridView.Rows(r).Tag, TagRowSS2Info)
-            GetMatrixValue(gridView, r, nCellCol, onip)
-            If nColor = 2 Then
-                l_lChk = Len(Trim(onip))
+            GetMatrixValue(gridView, r, nCellCol, szCell)
+            If nGrid = 2 Then
+                l_lChk = Len(Trim(szCell))
             Else
-                l_lChk = Val(onip)
+                l_lChk = Val(szCell)
             End If
             If l_lChk = 0 Then
                 szBuf = szBuf & Str(r + 1) & "行,"
@@ -726,16 +726,16 @@ BadExit:
                 l_bExistData = True
             End If
 
-            onip = GetTM(gridView, r, IIf(nColor = 2, 2, 1))  ' plate address or denban
+            szCell = GetTM(gridView, r, IIf(nGrid = 2, 2, 1))  ' plate address or denban
             ' For 2- and 3-wire output, Kigu and Tanshi are checked for full-width characters as
             ' well, except in grid 3.
-            If g_nDan > 0 And Not (nColor = 3) Then
-                onip = onip & rowTag.Kigu & rowTag.Tanshi
+            If g_nDan > 0 And Not (nGrid = 3) Then
+                szCell = szCell & rowTag.Kigu & rowTag.Tanshi
             End If
             ' Full-width characters are allowed only when isOver22 is true and the menu item is
             ' checked.
             If isOver22() And ZenkakumojiToolStripMenuItem.Checked Then
-            ElseIf HasZen(onip) Then
+            ElseIf HasZen(szCell) Then
                 l_szBuf2 = l_szBuf2 & Str(r + 1) & "行,"
                 l_bIsZen = True
                 If Len(l_szBuf2) > 160 Then
@@ -751,7 +751,7 @@ BadExit:
             ' Drop the trailing comma. The row numbers shown are 1-based and carry a leading space
             ' from Str.
             szBuf = Strings.Left(szBuf, Len(szBuf) - 1)
-            szBuf = szBuf & IIf(nColor = 2, "の線径値が不正です", "の個数が０です")
+            szBuf = szBuf & IIf(nGrid = 2, "の線径値が不正です", "の個数が０です")
             MsgBox(szBuf)
             CheckData = -1
         ElseIf l_bIsZen Then
