@@ -581,31 +581,29 @@ Module DnkVBTool
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Public Function jointlineCSV(ByRef aryStr() As String, ByVal lim As String, ByVal qut As String, ByRef max As Short) As String
         jointlineCSV = ""
-        Dim lbine As Short
-        Dim ubine As Short
-        Dim bine As Short
+        Dim idxLower As Short
+        Dim idxUpper As Short
+        Dim idx As Short
         Dim lineCsv As String = ""
-        Dim tmpQut As String = ""
 
-        tmpQut = qut
         ' Any error, such as an uninitialised array, ends the join and returns what was built so
         ' far, which may be empty.
         On Error GoTo DONE
 
-        lbine = LBound(aryStr)
-        ubine = UBound(aryStr)
+        idxLower = LBound(aryStr)
+        idxUpper = UBound(aryStr)
         ' A positive max joins only the first max elements counted from the lower bound. aryStr
         ' itself is only read.
-        If max > 0 And ubine > lbine + max - 1 Then ubine = lbine + max - 1
+        If max > 0 And idxUpper > idxLower + max - 1 Then idxUpper = idxLower + max - 1
 
         Dim nowStr As String
-        For bine = lbine To ubine
-            lineCsv += IIf(bine > lbine, lim, "")
-            nowStr = aryStr(bine)
+        For idx = idxLower To idxUpper
+            lineCsv += IIf(idx > idxLower, lim, "")
+            nowStr = aryStr(idx)
             If lim = "," Then
                 ' Only a comma delimiter quotes fields. Here qut is used as given, not forced as
                 ' in breaklineCSV, and an empty qut leaves fields bare.
-                nowStr = procAddQuoteCSV(nowStr, tmpQut)
+                nowStr = procAddQuoteCSV(nowStr, qut)
             End If
             lineCsv += nowStr
         Next
@@ -912,11 +910,9 @@ DONE:
             Exit Function
         End If
 
-        Dim WName As String
-        WName = strFilePath
         ' FindFirstFile also matches folders, so an existing directory path returns True as well.
         ' The ANSI entry point limits paths to the system code page.
-        ret = FindFirstFile(WName & Chr(0), wfd)
+        ret = FindFirstFile(strFilePath & Chr(0), wfd)
         rc = FindClose(ret)
         searchFile = (ret <> INVALID_HANDLE_VALUE)
     End Function

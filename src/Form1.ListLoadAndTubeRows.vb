@@ -209,7 +209,7 @@ Partial Friend Class Form1
             sortColumns.Add(1)  '番線
         End If
         sortColumns.Add(3)  '線形
-        If shtSonotaCols > 0 Then sortColumns.Add(CInt(shtSonotaCols))  'ソート用
+        If shtSonotaCols > 0 Then sortColumns.Add(shtSonotaCols)  'ソート用
         ' With G-line data, the panel is only the last key.
         If blnGdataExist = True Then
             sortColumns.Add(0)
@@ -734,7 +734,7 @@ Partial Friend Class Form1
                 '
                 ' 異なりをカウントする
                 '
-                senkei(senmax).LCnt = CShort(0)
+                senkei(senmax).LCnt = 0
                 ' Each distinct NetKey in the run adds its count less one, but a key seen only
                 ' once still adds one. NetKeys A, A, B give 1 + 1 = 2 rows, and A, B, C give 3.
                 For j As Short = 1 To Sn

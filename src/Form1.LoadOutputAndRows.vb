@@ -118,7 +118,7 @@ Partial Friend Class Form1
                         Else
                             ' From 10 up the suffix is "X" and the whole part only, e.g. "14.7"
                             ' gives "X14".
-                            szPath = szPath & "X" & String.Format(CStr(CInt(nNum)), "##")
+                            szPath = szPath & "X" & String.Format(CStr(nNum), "##")
                         End If
                         szPath = szPath & If(g_nFileFormat = 0, ".Tub", If(g_nFileFormat = 1, ".csv", ".ampc"))
                         ' The tag is read, changed and then assigned back to the row, so the new
