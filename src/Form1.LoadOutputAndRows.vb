@@ -274,7 +274,7 @@ Partial Friend Class Form1
     Private Sub Notepad(ByRef gridView As DataGridView)
         Dim i_2, i_1 As Integer
         Dim szName As String
-        Dim szToHule As String
+        Dim szPrevName As String
         Dim szLine As String
         Dim bOpened As Boolean
         Dim szTmp As String
@@ -326,14 +326,14 @@ Partial Friend Class Form1
             l_szTmpKiguPath = szTmp
         End If
 
-        szToHule = ""
+        szPrevName = ""
         ' The combined preview is rewritten each time, with each file under a header line and
         ' followed by a blank line.
         FileOpen(1, szTmp, OpenMode.Output)
         bOpened = False
         For i_2 = 0 To nCnt - 1
             szName = sName(i_2)
-            If szToHule <> szName Then
+            If szPrevName <> szName Then
                 If bOpened Then
                     PrintLine(1, "")
                     FileClose(2)
@@ -346,7 +346,7 @@ Partial Friend Class Form1
                     szLine = LineInput(2)
                     PrintLine(1, szLine)
                 Loop
-                szToHule = szName
+                szPrevName = szName
             End If
         Next i_2
         If bOpened Then
