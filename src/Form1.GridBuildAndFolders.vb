@@ -294,8 +294,7 @@ Exit_MakeSS:
 
         '選択行(SelectRows)の取得（下から順）
         Dim SelectRows As List(Of Integer) = gridView.SelectedCells.OfType(Of DataGridViewCell)().Select(Function(x) x.RowIndex).Distinct().OrderByDescending(Function(x) x).ToList()
-        Dim dgx, dgy As Integer
-        dgy = c.RowIndex
+        Dim dgx As Integer
         dgx = c.ColumnIndex
 
         '選択行に１件でもデータがある場合（非表示列分、数を減じる）

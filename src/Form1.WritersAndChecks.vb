@@ -108,16 +108,16 @@ Partial Friend Class Form1
         Exit Function
 
 L0:
-        WriteTubeData1 = 1
-
-        Exit Function
-
-L1:
         If l_bOK Then
             FileSystem.FileClose(1)
             l_bOK = False
         End If
 
+        WriteTubeData1 = 1
+
+        Exit Function
+
+L1:
         ' Error 61 is disk full. Any error stops output and the function returns 1.
         If (Err.Number = 61) Then
             MsgBox("ディスク容量が足りません。ファイル出力を中断します" + vbCrLf + "OKを押してください")
@@ -331,16 +331,16 @@ L1:
         Exit Function
 
 L0:
-        WriteTubeData23 = 1
-
-        Exit Function
-
-L1:
         If l_bOK Then
             FileSystem.FileClose(1)
             l_bOK = False
         End If
 
+        WriteTubeData23 = 1
+
+        Exit Function
+
+L1:
         If (Err.Number = 61) Then
             MsgBox("ディスク容量が足りません。ファイル出力を中断します" + vbCrLf + "OKを押してください")
             Err.Clear()
